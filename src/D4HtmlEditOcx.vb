@@ -1085,7 +1085,7 @@ Public Class D4HtmlEditOcx
         Else
             Do While Not s1.ToLower.Equals("tr")
                 ce = ce.parentElement
-                s1 = ce.tagName
+                If ce IsNot Nothing Then s1 = ce.tagName
                 If ce Is Nothing Then
                     Return Nothing
                 ElseIf s1.ToLower.Equals("body") Then
@@ -1108,7 +1108,7 @@ Public Class D4HtmlEditOcx
         Else
             Do While Not s1.ToLower.Equals("table")
                 ce = ce.parentElement
-                s1 = ce.tagName
+                If ce IsNot Nothing Then s1 = ce.tagName
                 If ce Is Nothing Then
                     Return Nothing
                 ElseIf s1.ToLower.Equals("body") Then

@@ -72,4 +72,23 @@ Public Class EventTests
         Input(editor, "OnKeyPress", press)
         Assert.True(press.Handled)
     End Sub
+
+    <Fact>
+    Public Sub DisposingUnadvisesTheSinkAndShowsTheDaysLeftOnce()
+        Dim editor As D4HtmlEditOcx = Open()
+        Dim shown As Integer = 0
+        Dim closer As New Timer With {.Interval = 200}
+        AddHandler closer.Tick, Sub()
+                                    For Each message As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
+                                        shown += 1
+                                        message.Close()
+                                    Next
+                                End Sub
+        closer.Start()
+        Assert.False(editor.FireEvent("oncontextmenu"))
+        editor.Dispose()
+        closer.Stop()
+        Assert.Equal(1, shown)
+        Assert.True(editor.FireEvent("oncontextmenu"))
+    End Sub
 End Class

@@ -333,14 +333,16 @@ Namespace mshtml
             loaded.Load(bstrUrl)
             Return loaded
         End Function
-        ''' <summary>A LINK to bstrHref, or an empty STYLE, at the end of HEAD.</summary>
+        ''' <summary>A LINK to bstrHref, or an empty STYLE, in HEAD: before style sheet lIndex, or last.</summary>
         Public Function createStyleSheet(Optional ByVal bstrHref As String = "", Optional ByVal lIndex As Integer = -1) As IHTMLStyleSheet
             Dim sheet As HtmlNode = dom.CreateElement(If(bstrHref = "", "style", "link"))
             If bstrHref <> "" Then
                 sheet.SetAttributeValue("rel", "stylesheet")
                 sheet.SetAttributeValue("href", bstrHref)
             End If
-            dom.DocumentNode.Descendants("head").First().AppendChild(sheet)
+            Dim head As HtmlNode = dom.DocumentNode.Descendants("head").First()
+            Dim sheets As List(Of HtmlNode) = head.ChildNodes.Where(Function(n) n.Name = "link" OrElse n.Name = "style").ToList()
+            If lIndex >= 0 AndAlso lIndex < sheets.Count Then head.InsertBefore(sheet, sheets(lIndex)) Else head.AppendChild(sheet)
             Changed()
             Return New HTMLStyleSheet(bstrHref)
         End Function
