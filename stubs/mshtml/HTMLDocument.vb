@@ -59,7 +59,7 @@ Namespace mshtml
         Public Property designMode As String = "Off"
         Public Property readyState As String = "uninitialized"
         ''' <summary>The zero-border setting that command 2328 last sent.</summary>
-        Public Property ZeroBorders As Object
+        Public ReadOnly Property ZeroBorders As Object
         ''' <summary>The glyph entries that command &amp;H921 added since &amp;H920 emptied them.</summary>
         Public ReadOnly Property GlyphTable As New List(Of Object)
 
@@ -68,7 +68,8 @@ Namespace mshtml
         Friend Sub Load(ByVal url As String)
             location_ = url
             dom = New HtmlAgilityPack.HtmlDocument
-            If FilePath() Is Nothing Then dom.LoadHtml("<html><head></head><body></body></html>") Else dom.Load(FilePath())
+            Dim file As String = FilePath()
+            If file Is Nothing Then dom.LoadHtml("<html><head></head><body></body></html>") Else dom.Load(file)
             wrappers.Clear()
             readyState = "complete"
             FireEvent("onreadystatechange")
@@ -132,8 +133,10 @@ Namespace mshtml
             If holder Is Nothing OrElse Not holder.AncestorsAndSelf("body").Any() Then Return BodyNode
             Return holder
         End Function
-        ''' <summary>The element whose markup is exactly the box's selected text.</summary>
+        ''' <summary>The element whose markup is exactly the box's selected text; Nothing for a
+        ''' collapsed caret.</summary>
         Friend Function Selected() As HtmlNode
+            If View.SelectionLength = 0 Then Return Nothing
             Dim start As Integer = View.SelectionStart, finish As Integer = View.SelectionStart + View.SelectionLength
             Return Spans().Where(Function(s) s.Item1.NodeType = HtmlNodeType.Element AndAlso s.Item2 = start AndAlso s.Item3 = finish).
                 Select(Function(s) s.Item1).FirstOrDefault()
@@ -237,7 +240,7 @@ Namespace mshtml
             If pguidCmdGroup <> EditGroup Then Return
             Select Case nCmdID
                 Case 2328
-                    ZeroBorders = pvaIn
+                    _ZeroBorders = pvaIn
                 Case &H921
                     GlyphTable.Add(pvaIn)
                 Case &H920
@@ -550,8 +553,9 @@ Namespace mshtml
 
         '---- the file behind the page ----
         Private Function FileDate(ByVal pick As Func(Of IO.FileInfo, Date)) As String
-            If FilePath() Is Nothing Then Return ""
-            Return pick(New IO.FileInfo(FilePath())).ToString("MM/dd/yyyy", Globalization.CultureInfo.InvariantCulture)
+            Dim file As String = FilePath()
+            If file Is Nothing Then Return ""
+            Return pick(New IO.FileInfo(file)).ToString("MM/dd/yyyy", Globalization.CultureInfo.InvariantCulture)
         End Function
         Public ReadOnly Property fileCreatedDate As String
             Get
@@ -571,13 +575,15 @@ Namespace mshtml
         ''' <summary>In bytes, "-1" when there is no file.</summary>
         Public ReadOnly Property fileSize As String
             Get
-                Return If(FilePath() Is Nothing, "-1", New IO.FileInfo(FilePath()).Length.ToString)
+                Dim file As String = FilePath()
+                Return If(file Is Nothing, "-1", New IO.FileInfo(file).Length.ToString)
             End Get
         End Property
         ''' <summary>The file's time, else now.</summary>
         Public ReadOnly Property lastModified As String
             Get
-                Dim stamp As Date = If(FilePath() Is Nothing, Date.Now, IO.File.GetLastWriteTime(FilePath()))
+                Dim file As String = FilePath()
+                Dim stamp As Date = If(file Is Nothing, Date.Now, IO.File.GetLastWriteTime(file))
                 Return stamp.ToString("MM/dd/yyyy HH:mm:ss", Globalization.CultureInfo.InvariantCulture)
             End Get
         End Property

@@ -248,8 +248,9 @@ Namespace mshtml
             End Get
         End Property
         Public Function createRange() As Object Implements IHTMLSelectionObject.createRange
-            If type = "Control" Then Return New HTMLControlRange(doc.Wrap(doc.Selected()))
             If doc.View Is Nothing Then Return New HTMLTxtRange(doc, -1, -1)
+            Dim element As HtmlNode = doc.Selected()
+            If element IsNot Nothing Then Return New HTMLControlRange(doc.Wrap(element))
             Return New HTMLTxtRange(doc, doc.View.SelectionStart, doc.View.SelectionStart + doc.View.SelectionLength)
         End Function
     End Class
