@@ -79,8 +79,8 @@ Public Class D4HtmlEditOcx
     '-------------------------------
     Private icp As System.Runtime.InteropServices.UCOMIConnectionPoint
     ''' <summary>
-    ''' A value of -1 means no event sink is advised. wb_Disposed calls Unadvise only when cook
-    ''' holds a real cookie.
+    ''' A value of -1 means no event sink is advised. wb_Disposed, and each load before it advises a
+    ''' new sink, call Unadvise only when cook holds a real cookie.
     ''' </summary>
     Private cook As Integer = -1
     ''' <summary>
@@ -201,13 +201,15 @@ Public Class D4HtmlEditOcx
         If m_doc Is Nothing Then LoadDocument("about:blank")
     End Sub
     ''' <summary>
-    ''' Subscribes the HTMLDocumentEvents2 sink to the new document. It then waits out the "loading"
-    ''' state and reapplies the four edit aids before raising DocumentComplete.
+    ''' Subscribes the HTMLDocumentEvents2 sink to the new document in place of the previous one. It
+    ''' then waits out the "loading" state and reapplies the four edit aids before raising
+    ''' DocumentComplete.
     ''' </summary>
     Private Sub wb_DocumentComplete(ByVal sender As Object, ByVal e As AxSHDocVw.DWebBrowserEvents2_DocumentCompleteEvent) Handles wb.DocumentComplete
         '-----------------注册事件---------------------------
         Dim i As System.Runtime.InteropServices.UCOMIConnectionPointContainer = wb.Document '这行不能修改,可以防止在IE里面出现保存信息的东西
         Dim g As Guid = GetType(MSHTML.HTMLDocumentEvents2).GUID
+        If cook <> -1 Then icp.Unadvise(cook)
         'find the event ('connection') point for the specified interface
         i.FindConnectionPoint(g, icp) 'the cp for DWebBrowserEvents2 interface
         'subscribe to the events by passing our EventSink
@@ -340,6 +342,7 @@ Public Class D4HtmlEditOcx
             '-----------------注册事件---------------------------
             Dim i As System.Runtime.InteropServices.UCOMIConnectionPointContainer = wb.Document '这行不能修改,可以防止在IE里面出现保存信息的东西
             Dim g As Guid = GetType(MSHTML.HTMLDocumentEvents2).GUID
+            If cook <> -1 Then icp.Unadvise(cook)
             'find the event ('connection') point for the specified interface
             i.FindConnectionPoint(g, icp) 'the cp for DWebBrowserEvents2 interface
             'subscribe to the events by passing our EventSink
@@ -414,8 +417,8 @@ Public Class D4HtmlEditOcx
         End If
     End Sub
     ''' <summary>
-    ''' Only absolutely positioned elements move. A missing or "0" zIndex is set to 100, as in
-    ''' setFront; otherwise it drops by one, so "5" becomes "4" and "1" becomes "0".
+    ''' Only absolutely positioned elements move. A missing zIndex is set to 100, as in setFront;
+    ''' otherwise it drops by one, so "5" becomes "4" and "0" becomes "-1".
     ''' </summary>
     Public Sub setBack()
         '后移一个图层
@@ -423,7 +426,7 @@ Public Class D4HtmlEditOcx
         Dim mElement As mshtml.IHTMLElement = getCurElement()
         If mElement Is Nothing Then Exit Sub
         If mElement.style.position.Trim.ToLower = "absolute" Then
-            If (mElement.style.zIndex Is Nothing) Or (mElement.style.zIndex = "0") Then
+            If mElement.style.zIndex Is Nothing Then
                 mElement.style.zIndex = "100"
             Else
                 mElement.style.zIndex = (Convert.ToInt32(mElement.style.zIndex) - 1).ToString
@@ -670,11 +673,13 @@ Public Class D4HtmlEditOcx
         RaiseEvent onDocumentkeydown()
     End Sub
     ''' <summary>
-    ''' Declared As Boolean with no Return, so it returns False. This holds for every Boolean
-    ''' handler below that lacks a Return.
+    ''' Returning True lets MSHTML type the character, as the selection, control selection and
+    ''' activation handlers below let it go on. A Boolean handler with no Return gives False, which
+    ''' cancels the event.
     ''' </summary>
     Private Function m_doc_onkeypress() As Boolean Handles m_doc.onkeypress
         RaiseEvent onDocumentkeypress()
+        Return True
     End Function
 
     Private Sub m_doc_onkeyup() Handles m_doc.onkeyup
@@ -721,10 +726,12 @@ Public Class D4HtmlEditOcx
 
     Private Function m_doc_onbeforeactivate() As Boolean Handles m_doc.onbeforeactivate
         RaiseEvent onbeforeactivate()
+        Return True
     End Function
 
     Private Function m_doc_onbeforedeactivate() As Boolean Handles m_doc.onbeforedeactivate
         RaiseEvent onbeforedeactivate()
+        Return True
     End Function
 
     Private Function m_doc_onbeforeupdate() As Boolean Handles m_doc.onbeforeupdate
@@ -733,6 +740,7 @@ Public Class D4HtmlEditOcx
 
     Private Function m_doc_oncontrolselect() As Boolean Handles m_doc.oncontrolselect
         RaiseEvent oncontrolselect()
+        Return True
     End Function
 
     Private Function m_doc_onerrorupdate() As Boolean Handles m_doc.onerrorupdate
@@ -749,6 +757,7 @@ Public Class D4HtmlEditOcx
 
     Private Function m_doc_onselectstart() As Boolean Handles m_doc.onselectstart
         RaiseEvent onselectstart()
+        Return True
     End Function
 
     Private Function m_doc_onstop() As Boolean Handles m_doc.onstop
@@ -1251,14 +1260,14 @@ Public Class D4HtmlEditOcx
                 t.deleteRow(endRow)
             Next
             Dim k As Integer = 0
-            ' Cells above whose span reaches into the deleted rows shrink by one, never below 1.
-            ' They shrink by one even when several rows were deleted.
+            ' Cells above whose span reaches into the deleted rows lose one for each deleted row
+            ' they cover, never going below 1.
             For i = 0 To endRow - 1
                 Dim row As mshtml.IHTMLTableRow = t.rows.item(i, i)
                 For k = 0 To row.cells.length - 1
                     Dim tc2 As mshtml.IHTMLTableCell = row.cells.item(k, k)
                     If (tc2.rowSpan > (endRow - i)) AndAlso (tc2.rowSpan > 1) Then
-                        tc2.rowSpan = tc2.rowSpan - 1
+                        tc2.rowSpan = tc2.rowSpan - (Math.Min(i + tc2.rowSpan - 1, z) - endRow + 1)
                     End If
                 Next
             Next

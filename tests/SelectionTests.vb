@@ -62,6 +62,11 @@ Public Class SelectionTests
         editor.setBack()
         Assert.Equal("4", editor.getElementById("d").style.zIndex)
         Assert.Contains("z-index: 4", Box(editor).Text)
+        editor = Open(Grid.Replace("z-index:5", "z-index:1"))
+        Caret(editor, "layer")
+        editor.setBack()
+        editor.setBack()
+        Assert.Equal("-1", editor.getElementById("d").style.zIndex)
         Dim before As String = Box(editor).Text
         Caret(editor, "B2")
         editor.setFront()
