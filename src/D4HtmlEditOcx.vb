@@ -1556,271 +1556,180 @@ Public Class D4HtmlEditOcx
     ''' Only the properties that test m_doc for Nothing return a default instead.
     ''' </summary>
     Public Function replaceNode(ByVal replacement As MSHTML.IHTMLDOMNode) As MSHTML.IHTMLDOMNode
-        Dim aaa As MSHTML.HTMLDocument = m_doc
-        Dim tmp As MSHTML.IHTMLDOMNode = aaa.replaceNode(replacement)
-        Return tmp
+        Return m_doc.replaceNode(replacement)
     End Function
     Public Function replaceChild(ByVal newChild As MSHTML.IHTMLDOMNode, ByVal oldChild As MSHTML.IHTMLDOMNode) As MSHTML.IHTMLDOMNode
-        Dim aaa As MSHTML.HTMLDocument = m_doc
-        Dim tmp As MSHTML.IHTMLDOMNode = aaa.replaceChild(newChild, oldChild)
-        Return tmp
+        Return m_doc.replaceChild(newChild, oldChild)
     End Function
     Public Function removeNode(Optional ByVal fDeep As Boolean = False) As MSHTML.IHTMLDOMNode
-        Dim aaa As MSHTML.HTMLDocument = m_doc
-        Dim tmp As MSHTML.IHTMLDOMNode = aaa.removeNode(fDeep)
-        Return tmp
+        Return m_doc.removeNode(fDeep)
     End Function
     Public Function removeChild(ByVal oldChild As MSHTML.IHTMLDOMNode) As MSHTML.IHTMLDOMNode
-        Dim aaa As MSHTML.HTMLDocument = m_doc
-        Dim tmp As MSHTML.IHTMLDOMNode = aaa.removeChild(oldChild)
-        Return tmp
+        Return m_doc.removeChild(oldChild)
     End Function
     Public Function readyState() As String
-        Dim aaa As MSHTML.HTMLDocument = m_doc
-        Dim tmp As String = aaa.readyState
-        Return tmp
+        Return m_doc.readyState
     End Function
     Public Function title() As String
-        Dim aaa As MSHTML.HTMLDocument = m_doc
-        Dim tmp As String = aaa.title
-        Return tmp
+        Return m_doc.title
     End Function
     Public Function toString2() As String
-        Dim aaa As MSHTML.HTMLDocument = m_doc
-        Dim tmp As String = aaa.toString
-        Return tmp
+        Return m_doc.toString
     End Function
     Public ReadOnly Property nodeValue() As Object
         Get
-            Dim aaa As MSHTML.HTMLDocument = m_doc
-            Dim tmp As Object = aaa.nodeValue
-            Return tmp
+            Return m_doc.nodeValue
         End Get
     End Property
     Public ReadOnly Property nodeType() As Long
         Get
-            Dim aaa As MSHTML.HTMLDocument = m_doc
-            Dim tmp As Long = aaa.nodeType
-            Return tmp
+            Return m_doc.nodeType
         End Get
     End Property
     Public ReadOnly Property nodeName() As String
         Get
-            Dim aaa As MSHTML.HTMLDocument = m_doc
-            Dim tmp As String = aaa.nodeName
-            Return tmp
+            Return m_doc.nodeName
         End Get
     End Property
     Public ReadOnly Property location2() As MSHTML.HTMLLocation
         Get
-            Dim aaa As MSHTML.HTMLDocument = m_doc
-            Dim tmp As MSHTML.HTMLLocation = aaa.location
-            Return tmp
+            Return m_doc.location
         End Get
     End Property
     Public ReadOnly Property links() As MSHTML.IHTMLElementCollection
         Get
-            Dim aaa As MSHTML.HTMLDocument = m_doc
-            Dim tmp As MSHTML.IHTMLElementCollection = aaa.links
-            Return tmp
+            Return m_doc.links
         End Get
     End Property
     Public ReadOnly Property lastModified() As String
         Get
-            Dim aaa As MSHTML.HTMLDocument = m_doc
-            Dim tmp As String = aaa.lastModified
-            Return tmp
+            Return m_doc.lastModified
         End Get
     End Property
     Public ReadOnly Property lastChild() As MSHTML.IHTMLDOMNode
         Get
-            Dim aaa As MSHTML.HTMLDocument = m_doc
-            Dim tmp As MSHTML.IHTMLDOMNode = aaa.lastChild
-            Return tmp
+            Return m_doc.lastChild
         End Get
     End Property
     Public Function insertBefore(ByVal newChild As MSHTML.IHTMLDOMNode, Optional ByVal refChild As Object = "") As MSHTML.IHTMLDOMNode
-        Dim aaa As MSHTML.HTMLDocument = m_doc
-        Dim tmp As MSHTML.IHTMLDOMNode = aaa.insertBefore(newChild, refChild)
-        Return tmp
+        Return m_doc.insertBefore(newChild, refChild)
     End Function
     Public Function hasFocus() As Boolean
-        Dim aaa As MSHTML.HTMLDocument = m_doc
-        Dim tmp As Boolean = aaa.hasFocus
-        Return tmp
+        Return m_doc.hasFocus
     End Function
     Public Function hasChildNodes() As Boolean
-        Dim aaa As MSHTML.HTMLDocument = m_doc
-        Dim tmp As Boolean = aaa.hasChildNodes
-        Return tmp
+        Return m_doc.hasChildNodes
     End Function
     Public Function getElementsByTagName(ByVal v As String) As MSHTML.IHTMLElementCollection
-        Dim aaa As MSHTML.HTMLDocument = m_doc
-        Dim tmp As MSHTML.IHTMLElementCollection = aaa.getElementsByTagName(v)
-        Return tmp
+        Return m_doc.getElementsByTagName(v)
     End Function
     Public Function getElementsByName(ByVal v As String) As MSHTML.IHTMLElementCollection
-        Dim aaa As MSHTML.HTMLDocument = m_doc
-        Dim tmp As MSHTML.IHTMLElementCollection = aaa.getElementsByName(v)
-        Return tmp
+        Return m_doc.getElementsByName(v)
     End Function
     Public Function getElementById(ByVal v As String) As MSHTML.IHTMLElement
-        Dim aaa As MSHTML.HTMLDocument = m_doc
-        Dim tmp As MSHTML.IHTMLElement = aaa.getElementById(v)
-        Return tmp
+        Return m_doc.getElementById(v)
     End Function
     Public Function FireEvent(ByVal bstrEventName As String, Optional ByVal pvarEventObject As Object = "") As Boolean
-        Dim aaa As MSHTML.HTMLDocument = m_doc
-        Dim tmp As Boolean = aaa.FireEvent(bstrEventName, pvarEventObject)
-        Return tmp
+        Return m_doc.FireEvent(bstrEventName, pvarEventObject)
     End Function
     Public Function createTextNode(ByVal text As String) As MSHTML.IHTMLDOMNode
-        Dim aaa As MSHTML.HTMLDocument = m_doc
-        Dim tmp As MSHTML.IHTMLDOMNode = aaa.createTextNode(text)
-        Return tmp
+        Return m_doc.createTextNode(text)
     End Function
     Public Function createStyleSheet(Optional ByVal bstrHref As String = "", Optional ByVal lIndex As Long = -1) As MSHTML.IHTMLStyleSheet
-        Dim aaa As MSHTML.HTMLDocument = m_doc
-        Dim tmp As MSHTML.IHTMLStyleSheet = aaa.createStyleSheet(bstrHref, lIndex)
-        Return tmp
+        Return m_doc.createStyleSheet(bstrHref, lIndex)
     End Function
     Public Function createRenderStyle(ByVal v As String) As MSHTML.IHTMLRenderStyle
-        Dim aaa As MSHTML.HTMLDocument = m_doc
-        Dim tmp As MSHTML.IHTMLRenderStyle = aaa.createRenderStyle(v)
-        Return tmp
+        Return m_doc.createRenderStyle(v)
     End Function
     Public Function CreateEventObject(Optional ByVal pvarEventObject As Object = "") As MSHTML.IHTMLEventObj
-        Dim aaa As MSHTML.HTMLDocument = m_doc
-        Dim tmp As MSHTML.IHTMLEventObj = aaa.CreateEventObject(pvarEventObject)
-        Return tmp
+        Return m_doc.CreateEventObject(pvarEventObject)
     End Function
     Public Function createElement(ByVal eTag As String) As MSHTML.IHTMLElement
-        Dim aaa As MSHTML.HTMLDocument = m_doc
-        Dim tmp As MSHTML.IHTMLElement = aaa.createElement(eTag)
-        Return tmp
+        Return m_doc.createElement(eTag)
     End Function
     Public Function createDocumentFromUrl(ByVal bstrUrl As String, ByVal bstrOptions As String) As MSHTML.IHTMLDocument2
-        Dim aaa As MSHTML.HTMLDocument = m_doc
-        Dim tmp As MSHTML.IHTMLDocument2 = aaa.createDocumentFromUrl(bstrUrl, bstrOptions)
-        Return tmp
+        Return m_doc.createDocumentFromUrl(bstrUrl, bstrOptions)
     End Function
     Public Function createDocumentFragment() As MSHTML.IHTMLDocument2
-        Dim aaa As MSHTML.HTMLDocument = m_doc
-        Dim tmp As MSHTML.IHTMLDocument2 = aaa.createDocumentFragment
-        Return tmp
+        Return m_doc.createDocumentFragment
     End Function
     Public Function createComment(ByVal bstrdata As String) As MSHTML.IHTMLDOMNode
-        Dim aaa As MSHTML.HTMLDocument = m_doc
-        Dim tmp As MSHTML.IHTMLDOMNode = aaa.createComment(bstrdata)
-        Return tmp
+        Return m_doc.createComment(bstrdata)
     End Function
     Public Function createAttribute(ByVal bstrattrName As String) As MSHTML.IHTMLDOMAttribute
-        Dim aaa As MSHTML.HTMLDocument = m_doc
-        Dim tmp As MSHTML.IHTMLDOMAttribute = aaa.createAttribute(bstrattrName)
-        Return tmp
+        Return m_doc.createAttribute(bstrattrName)
     End Function
     Public ReadOnly Property compatMode() As String
         Get
-            Dim aaa As MSHTML.HTMLDocument = m_doc
-            Dim tmp As String = aaa.compatMode
-            Return tmp
+            Return m_doc.compatMode
         End Get
     End Property
     Public Sub docClose()
-        Dim aaa As MSHTML.HTMLDocument = m_doc
-        aaa.close()
+        m_doc.close()
     End Sub
     Public Function cloneNode(ByVal fDeep As Boolean) As MSHTML.IHTMLDOMNode
-        Dim aaa As MSHTML.HTMLDocument = m_doc
-        Dim tmp As MSHTML.IHTMLDOMNode = aaa.cloneNode(fDeep)
-        Return tmp
+        Return m_doc.cloneNode(fDeep)
     End Function
     Public Sub docClear()
-        Dim aaa As MSHTML.HTMLDocument = m_doc
-        aaa.clear()
+        m_doc.clear()
     End Sub
     Public Sub focus2()
-        Dim aaa As MSHTML.HTMLDocument = m_doc
-        aaa.focus()
+        m_doc.focus()
     End Sub
     Public ReadOnly Property firstChild() As MSHTML.IHTMLDOMNode
         Get
-            Dim aaa As MSHTML.HTMLDocument = m_doc
-            Dim tmp As MSHTML.IHTMLDOMNode = aaa.firstChild
-            Return tmp
+            Return m_doc.firstChild
         End Get
     End Property
     Public ReadOnly Property forms() As MSHTML.IHTMLElementCollection
         Get
-            Dim aaa As MSHTML.HTMLDocument = m_doc
-            Dim tmp As MSHTML.IHTMLElementCollection = aaa.forms
-            Return tmp
+            Return m_doc.forms
         End Get
     End Property
     Public ReadOnly Property frames() As MSHTML.FramesCollection
         Get
-            Dim aaa As MSHTML.HTMLDocument = m_doc
-            Dim tmp As MSHTML.FramesCollection = aaa.frames
-            Return tmp
+            Return m_doc.frames
         End Get
     End Property
     Public ReadOnly Property documentElement() As MSHTML.IHTMLElement
         Get
-            Dim aaa As MSHTML.HTMLDocument = m_doc
-            Dim tmp As MSHTML.IHTMLElement = aaa.documentElement
-            Return tmp
+            Return m_doc.documentElement
         End Get
     End Property
     Public ReadOnly Property childNodes() As Object
         Get
-            Dim aaa As MSHTML.HTMLDocument = m_doc
-            Dim tmp As Object = aaa.childNodes
-            Return tmp
+            Return m_doc.childNodes
         End Get
     End Property
     Public ReadOnly Property body() As MSHTML.IHTMLElement
         Get
-            Dim aaa As MSHTML.HTMLDocument = m_doc
-            Dim tmp As MSHTML.IHTMLElement = aaa.body
-            Return tmp
+            Return m_doc.body
         End Get
     End Property
     Public ReadOnly Property attributes() As Object
         Get
-            Dim aaa As MSHTML.HTMLDocument = m_doc
-            Dim tmp As Object = aaa.attributes
-            Return tmp
+            Return m_doc.attributes
         End Get
     End Property
     Public Function attachEvent(ByVal ev As String, ByVal pdisp As Object) As Boolean
-        Dim aaa As MSHTML.HTMLDocument = m_doc
-        Dim tmp As Boolean = aaa.attachEvent(ev, pdisp)
-        Return tmp
+        Return m_doc.attachEvent(ev, pdisp)
     End Function
     Public Function appendChild(ByVal newChild As MSHTML.IHTMLDOMNode) As MSHTML.IHTMLDOMNode
-        Dim aaa As MSHTML.HTMLDocument = m_doc
-        Dim tmp As MSHTML.IHTMLDOMNode = aaa.appendChild(newChild)
-        Return tmp
+        Return m_doc.appendChild(newChild)
     End Function
     Public ReadOnly Property anchors() As MSHTML.IHTMLElementCollection
         Get
-            Dim aaa As MSHTML.HTMLDocument = m_doc
-            Dim tmp As MSHTML.IHTMLElementCollection = aaa.anchors
-            Return tmp
+            Return m_doc.anchors
         End Get
     End Property
     Public ReadOnly Property applets() As MSHTML.IHTMLElementCollection
         Get
-            Dim aaa As MSHTML.HTMLDocument = m_doc
-            Dim tmp As MSHTML.IHTMLElementCollection = aaa.applets
-            Return tmp
+            Return m_doc.applets
         End Get
     End Property
     Public ReadOnly Property all() As MSHTML.IHTMLElementCollection
         Get
-            Dim aaa As MSHTML.HTMLDocument = m_doc
-            Dim tmp As MSHTML.IHTMLElementCollection = aaa.all
-            Return tmp
+            Return m_doc.all
         End Get
     End Property
     ''' <summary>
@@ -1829,15 +1738,12 @@ Public Class D4HtmlEditOcx
     Public Property linkColor() As Object
         Get
             If Not m_doc Is Nothing Then
-                Dim aaa As MSHTML.HTMLDocument = m_doc
-                Dim tmp As Object = aaa.linkColor
-                Return tmp
+                Return m_doc.linkColor
             End If
         End Get
         Set(ByVal Value As Object)
             If Not m_doc Is Nothing Then
-                Dim aaa As MSHTML.HTMLDocument = m_doc
-                aaa.linkColor = Value
+                m_doc.linkColor = Value
             End If
         End Set
     End Property
@@ -1849,9 +1755,7 @@ Public Class D4HtmlEditOcx
         Get
             Try
                 If Not m_doc Is Nothing Then
-                    Dim aaa As MSHTML.HTMLDocument = m_doc
-                    Dim tmp As String = aaa.domain
-                    Return tmp
+                    Return m_doc.domain
                 End If
             Catch
             End Try
@@ -1861,9 +1765,7 @@ Public Class D4HtmlEditOcx
         Get
             Try
                 If Not m_doc Is Nothing Then
-                    Dim aaa As MSHTML.HTMLDocument = m_doc
-                    Dim tmp As String = aaa.fileCreatedDate
-                    Return tmp
+                    Return m_doc.fileCreatedDate
                 End If
             Catch
             End Try
@@ -1873,9 +1775,7 @@ Public Class D4HtmlEditOcx
         Get
             Try
                 If Not m_doc Is Nothing Then
-                    Dim aaa As MSHTML.HTMLDocument = m_doc
-                    Dim tmp As String = aaa.fileModifiedDate
-                    Return tmp
+                    Return m_doc.fileModifiedDate
                 End If
             Catch
             End Try
@@ -1885,9 +1785,7 @@ Public Class D4HtmlEditOcx
         Get
             Try
                 If Not m_doc Is Nothing Then
-                    Dim aaa As MSHTML.HTMLDocument = m_doc
-                    Dim tmp As String = aaa.fileSize
-                    Return tmp
+                    Return m_doc.fileSize
                 End If
             Catch
             End Try
@@ -1897,9 +1795,7 @@ Public Class D4HtmlEditOcx
         Get
             Try
                 If Not m_doc Is Nothing Then
-                    Dim aaa As MSHTML.HTMLDocument = m_doc
-                    Dim tmp As String = aaa.fileUpdatedDate
-                    Return tmp
+                    Return m_doc.fileUpdatedDate
                 End If
             Catch
             End Try
@@ -1908,15 +1804,12 @@ Public Class D4HtmlEditOcx
     Public Property alinkColor() As Object
         Get
             If Not m_doc Is Nothing Then
-                Dim aaa As MSHTML.HTMLDocument = m_doc
-                Dim tmp As Object = aaa.alinkColor
-                Return tmp
+                Return m_doc.alinkColor
             End If
         End Get
         Set(ByVal Value As Object)
             If Not m_doc Is Nothing Then
-                Dim aaa As MSHTML.HTMLDocument = m_doc
-                aaa.alinkColor = Value
+                m_doc.alinkColor = Value
             End If
 
         End Set
@@ -1962,9 +1855,7 @@ Public Class D4HtmlEditOcx
     End Property
     Public ReadOnly Property activeElement() As MSHTML.IHTMLElement
         Get
-            Dim aaa As MSHTML.HTMLDocument = m_doc
-            Dim tmp As MSHTML.IHTMLElement = aaa.activeElement
-            Return tmp
+            Return m_doc.activeElement
         End Get
     End Property
     ''' <summary>
@@ -1978,28 +1869,24 @@ Public Class D4HtmlEditOcx
     Property url() As String
         Get
             If Not m_doc Is Nothing Then
-                Dim aaa As MSHTML.HTMLDocument = m_doc
-                Return aaa.url
+                Return m_doc.url
             End If
         End Get
         Set(ByVal Value As String)
             If Not m_doc Is Nothing Then
-                Dim aaa As MSHTML.HTMLDocument = m_doc
-                aaa.url = Value
+                m_doc.url = Value
             End If
         End Set
     End Property
     Property cookie() As String
         Get
             If Not m_doc Is Nothing Then
-                Dim aaa As MSHTML.HTMLDocument = m_doc
-                Return aaa.cookie
+                Return m_doc.cookie
             End If
         End Get
         Set(ByVal Value As String)
             If Not m_doc Is Nothing Then
-                Dim aaa As MSHTML.HTMLDocument = m_doc
-                aaa.cookie = Value
+                m_doc.cookie = Value
             End If
         End Set
     End Property
