@@ -26,29 +26,25 @@ Public Class HandleWebBrowserDHTMLEvents
     ''' defaults leave the browser's behaviour unchanged.
     ''' </summary>
     Overridable Overloads Function onbeforeactivate(ByVal e As mshtml.IHTMLEventObj) As Boolean Implements mshtml.HTMLDocumentEvents2.onbeforeactivate
-        Dim bResult As Boolean = True
-        Return bResult
+        Return True
     End Function
 
     Overridable Overloads Function onbeforedeactivate(ByVal e As mshtml.IHTMLEventObj) As Boolean Implements mshtml.HTMLDocumentEvents2.onbeforedeactivate
-        Dim bResult As Boolean = True
-        Return bResult
+        Return True
     End Function
 
     Overridable Overloads Sub onbeforeeditfocus(ByVal e As mshtml.IHTMLEventObj) Implements mshtml.HTMLDocumentEvents2.onbeforeeditfocus
     End Sub
 
     Overridable Overloads Function onbeforeupdate(ByVal e As mshtml.IHTMLEventObj) As Boolean Implements mshtml.HTMLDocumentEvents2.onbeforeupdate
-        Dim bResult As Boolean = True
-        Return bResult
+        Return True
     End Function
 
     Overridable Overloads Sub oncellchange(ByVal e As mshtml.IHTMLEventObj) Implements mshtml.HTMLDocumentEvents2.oncellchange
     End Sub
 
     Overridable Overloads Function onclick(ByVal e As mshtml.IHTMLEventObj) As Boolean Implements mshtml.HTMLDocumentEvents2.onclick
-        Dim bResult As Boolean = True
-        Return bResult
+        Return True
     End Function
 
 
@@ -58,13 +54,11 @@ Public Class HandleWebBrowserDHTMLEvents
     ''' returns True brings it back.
     ''' </summary>
     Overridable Overloads Function oncontextmenu(ByVal e As mshtml.IHTMLEventObj) As Boolean Implements mshtml.HTMLDocumentEvents2.oncontextmenu
-        Dim bResult As Boolean = False
-        Return bResult
+        Return False
     End Function
 
     Overridable Overloads Function oncontrolselect(ByVal e As mshtml.IHTMLEventObj) As Boolean Implements mshtml.HTMLDocumentEvents2.oncontrolselect
-        Dim bResult As Boolean = True
-        Return bResult
+        Return True
     End Function
 
     Overridable Overloads Sub ondataavailable(ByVal e As mshtml.IHTMLEventObj) Implements mshtml.HTMLDocumentEvents2.ondataavailable
@@ -77,8 +71,7 @@ Public Class HandleWebBrowserDHTMLEvents
     End Sub
 
     Overridable Overloads Function ondblclick(ByVal e As mshtml.IHTMLEventObj) As Boolean Implements mshtml.HTMLDocumentEvents2.ondblclick
-        Dim bResult As Boolean = True
-        Return bResult
+        Return True
     End Function
 
     Overridable Overloads Sub ondeactivate(ByVal e As mshtml.IHTMLEventObj) Implements mshtml.HTMLDocumentEvents2.ondeactivate
@@ -89,13 +82,11 @@ Public Class HandleWebBrowserDHTMLEvents
     ''' it begins.
     ''' </summary>
     Overridable Overloads Function ondragstart(ByVal e As mshtml.IHTMLEventObj) As Boolean Implements mshtml.HTMLDocumentEvents2.ondragstart
-        Dim bResult As Boolean = True
-        Return bResult
+        Return True
     End Function
 
     Overridable Overloads Function onerrorupdate(ByVal e As mshtml.IHTMLEventObj) As Boolean Implements mshtml.HTMLDocumentEvents2.onerrorupdate
-        Dim bResult As Boolean = True
-        Return bResult
+        Return True
     End Function
 
     Overridable Overloads Sub onfocusin(ByVal e As mshtml.IHTMLEventObj) Implements mshtml.HTMLDocumentEvents2.onfocusin
@@ -105,8 +96,7 @@ Public Class HandleWebBrowserDHTMLEvents
     End Sub
 
     Overridable Overloads Function onhelp(ByVal e As mshtml.IHTMLEventObj) As Boolean Implements mshtml.HTMLDocumentEvents2.onhelp
-        Dim bResult As Boolean = True
-        Return bResult
+        Return True
     End Function
 
     Overridable Overloads Sub onkeydown(ByVal e As mshtml.IHTMLEventObj) Implements mshtml.HTMLDocumentEvents2.onkeydown
@@ -117,8 +107,7 @@ Public Class HandleWebBrowserDHTMLEvents
     ''' the document.
     ''' </summary>
     Overridable Overloads Function onkeypress(ByVal e As mshtml.IHTMLEventObj) As Boolean Implements mshtml.HTMLDocumentEvents2.onkeypress
-        Dim bResult As Boolean = True
-        Return bResult
+        Return True
     End Function
 
     Overridable Overloads Sub onkeyup(ByVal e As mshtml.IHTMLEventObj) Implements mshtml.HTMLDocumentEvents2.onkeyup
@@ -140,8 +129,7 @@ Public Class HandleWebBrowserDHTMLEvents
     End Sub
 
     Overridable Overloads Function onmousewheel(ByVal e As mshtml.IHTMLEventObj) As Boolean Implements mshtml.HTMLDocumentEvents2.onmousewheel
-        Dim bResult As Boolean = True
-        Return bResult
+        Return True
     End Function
 
 
@@ -155,8 +143,7 @@ Public Class HandleWebBrowserDHTMLEvents
     End Sub
 
     Overridable Overloads Function onrowexit(ByVal e As mshtml.IHTMLEventObj) As Boolean Implements mshtml.HTMLDocumentEvents2.onrowexit
-        Dim bResult As Boolean = True
-        Return bResult
+        Return True
     End Function
 
     Overridable Overloads Sub onrowsdelete(ByVal e As mshtml.IHTMLEventObj) Implements mshtml.HTMLDocumentEvents2.onrowsdelete
@@ -169,13 +156,11 @@ Public Class HandleWebBrowserDHTMLEvents
     ''' An override returning False here prevents a new selection from starting in the document.
     ''' </summary>
     Overridable Overloads Function onselectstart(ByVal e As mshtml.IHTMLEventObj) As Boolean Implements mshtml.HTMLDocumentEvents2.onselectstart
-        Dim bResult As Boolean = True
-        Return bResult
+        Return True
     End Function
 
     Overridable Overloads Function onstop(ByVal e As mshtml.IHTMLEventObj) As Boolean Implements mshtml.HTMLDocumentEvents2.onstop
-        Dim bResult As Boolean = True
-        Return bResult
+        Return True
     End Function
 
 End Class
