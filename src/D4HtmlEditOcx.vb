@@ -1006,8 +1006,6 @@ Public Class D4HtmlEditOcx
         Dim curSelection As mshtml.IHTMLControlRange
         Dim doc As mshtml.IHTMLDocument2
         Dim eCurElement As mshtml.IHTMLElement
-        Dim htmlDocumentClass As New mshtml.HTMLDocumentClass
-        doc = htmlDocumentClass
         doc = CType(Me.wb.Document, mshtml.IHTMLDocument2)
         doc.selection.createRange()
         If doc.selection.type = "Control" Then
@@ -1031,12 +1029,9 @@ Public Class D4HtmlEditOcx
     ''' </summary>
     Public Function getSelectionType() As String
         Dim doc As mshtml.IHTMLDocument2
-        Dim htmlDocumentClass As New mshtml.HTMLDocumentClass
-        doc = htmlDocumentClass
         doc = CType(Me.wb.Document, mshtml.IHTMLDocument2)
         doc.selection.createRange()
-        Dim s As String = doc.selection.type
-        Return s
+        Return doc.selection.type
     End Function
     ''' <summary>
     ''' Returns False without pasting when the selection is a control range, since only a text range
@@ -1046,9 +1041,7 @@ Public Class D4HtmlEditOcx
     Public Function pasteHtml(ByVal s As String) As Boolean
         On Error Resume Next
         Dim doc As mshtml.IHTMLDocument2
-        Dim htmlDocumentClass As New mshtml.HTMLDocumentClass
         Dim b As Boolean = False
-        doc = htmlDocumentClass
         doc = CType(Me.wb.Document, mshtml.IHTMLDocument2)
         If doc.selection.type = "Control" Then
             Return b
@@ -1064,8 +1057,6 @@ Public Class D4HtmlEditOcx
     Public Function elementFromPoint(ByVal x As Integer, ByVal y As Integer) As mshtml.IHTMLElement
         On Error Resume Next
         Dim doc As mshtml.IHTMLDocument2
-        Dim htmlDocumentClass As New mshtml.HTMLDocumentClass
-        doc = htmlDocumentClass
         doc = CType(Me.wb.Document, mshtml.IHTMLDocument2)
         Return doc.elementFromPoint(x, y)
     End Function
