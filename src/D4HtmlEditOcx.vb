@@ -386,7 +386,7 @@ Public Class D4HtmlEditOcx
         Dim o As htmlinterface.IOleCommandTarget
         o = m_doc
         Dim CGID As New Guid("DE4BA900-59CA-11CF-9592-444553540000")
-        o.Exec(CGID, Convert.ToUInt32(&H920), 0, Nothing, Nothing)   'IDM_EMPTYGLYPHTABLE
+        o.Exec(CGID, &H920, 0, Nothing, Nothing)   'IDM_EMPTYGLYPHTABLE
     End Sub
     ''' <summary>
     ''' LiveResize works as a toggle, so it is executed only when the queried state differs from
@@ -484,11 +484,11 @@ Public Class D4HtmlEditOcx
             args(15) = "%%table^^%%" & tmp & "table.gif^^%%0^^%%3^^%%3^^%%4^^%%20^^%%15^^%%20^^%%15^^**"
             args(16) = "%%trans^^%%" & tmp & "trans.gif^^%%0^^%%3^^%%3^^%%4^^%%20^^%%15^^%%20^^%%15^^**"
             For i = 0 To c - 1
-                o.Exec(CGID, Convert.ToUInt32(&H921), 0, args(i), Nothing)  'IDM_ADDTOGLYPHTABLE
+                o.Exec(CGID, &H921, 0, args(i), Nothing)  'IDM_ADDTOGLYPHTABLE
             Next
         Else
             ' With showGlyph off, the glyph table is emptied, so glyphs added earlier disappear.
-            o.Exec(CGID, Convert.ToUInt32(&H920), 0, Nothing, Nothing)   'IDM_EMPTYGLYPHTABLE
+            o.Exec(CGID, &H920, 0, Nothing, Nothing)   'IDM_EMPTYGLYPHTABLE
         End If
     End Sub
     ''' <summary>
@@ -550,7 +550,7 @@ Public Class D4HtmlEditOcx
                 ' attributes. For a border of "" this gives an empty runtime border, and MSHTML's
                 ' default rendering shows again.
                 For i = 0 To obtables.length - 1
-                    table = CType(obtables.item(i), mshtml.HTMLTable)
+                    table = obtables.item(i)
                     st = table
                     If (table.border = "0" Or table.border = "") And table.cells.length > 0 Then
                         '----------------------------------------------
@@ -1046,7 +1046,7 @@ Public Class D4HtmlEditOcx
         If doc.selection.type = "Control" Then
             Return b
         End If
-        Dim tr As mshtml.IHTMLTxtRange = CType(doc.selection.createRange(), mshtml.IHTMLTxtRange)
+        Dim tr As mshtml.IHTMLTxtRange = doc.selection.createRange()
         tr.pasteHTML(s)
         b = True
         Return b
